@@ -1,3 +1,6 @@
+' フォームは一つずつ開く
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class DialogTests
 
     ''' <summary>開けないデータベース: 一覧は空のまま、例外は出ない</summary>
