@@ -11,11 +11,19 @@ Public Class DialogTests
         Return CType(dlg.Controls.Find(name, True)(0), T)
     End Function
 
+    ''' <summary>呼び出し側と同じ手順でダイアログを開く</summary>
+    Public Shared Function Open(ByVal connectionString As String, Optional ByVal 有効区分 As Integer? = Nothing) As Pelnotra.Dialog.Dia_商品検索TB
+        Dim dlg As New Pelnotra.Dialog.Dia_商品検索TB
+        dlg.ConnectionString = connectionString
+        dlg.AppTitle = "Tests"
+        If 有効区分.HasValue Then dlg.有効区分 = 有効区分.Value
+        dlg.Show()
+        Return dlg
+    End Function
+
     <Fact>
     Public Sub CloseWithoutChoosingHandsBackNothing()
-        Using dlg As New Pelnotra.Dialog.Dia_商品検索TB
-            dlg.ConnectionString = ClosedPort
-            dlg.Show()
+        Using dlg = Open(ClosedPort)
             Find(Of Button)(dlg, "btn_閉じる").PerformClick()
             Assert.False(dlg.Visible)
             Assert.False(dlg.確定)
@@ -26,9 +34,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub UnreachableDatabaseLeavesTheListEmpty()
-        Using dlg As New Pelnotra.Dialog.Dia_商品検索TB
-            dlg.ConnectionString = ClosedPort
-            dlg.Show()
+        Using dlg = Open(ClosedPort)
             Assert.Equal(0, Find(Of DataGridView)(dlg, "dgv_一覧").RowCount)
             Assert.Equal("商品を選択して、【選択(F1)】ボタンをクリックしてください", Find(Of Label)(dlg, "lbl_Message").Text)
         End Using

@@ -26,22 +26,13 @@ Public Class ListTests
         End Using
     End Sub
 
-    Private Shared Function Open(ByVal 有効区分 As Integer?) As Pelnotra.Dialog.Dia_商品検索TB
-        Dim dlg As New Pelnotra.Dialog.Dia_商品検索TB
-        dlg.ConnectionString = StandIn
-        dlg.AppTitle = "Tests"
-        If 有効区分.HasValue Then dlg.有効区分 = 有効区分.Value
-        dlg.Show()
-        Return dlg
-    End Function
-
     Private Shared Function Rows(ByVal grid As DataGridView) As String()
         Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).ToArray()
     End Function
 
     <Fact>
     Public Sub ListsActiveProductsByDefault()
-        Using dlg = Open(Nothing)
+        Using dlg = DialogTests.Open(StandIn)
             Dim grid = DialogTests.Find(Of DataGridView)(dlg, "dgv_一覧")
             Assert.Equal({"1|りんご|リンゴ|果物|◎", "2|みかん|ミカン||◎"}, Rows(grid))
             Assert.Equal("登録件数　  2　件", DialogTests.Find(Of Label)(dlg, "lbl_登録件数").Text)
@@ -51,14 +42,14 @@ Public Class ListTests
 
     <Fact>
     Public Sub Lists有効区分0IncludesInactiveProducts()
-        Using dlg = Open(0)
+        Using dlg = DialogTests.Open(StandIn, 0)
             Assert.Equal({"1|りんご|リンゴ|果物|◎", "2|みかん|ミカン||◎", "3|ぶどう|ブドウ|果物|×"}, Rows(DialogTests.Find(Of DataGridView)(dlg, "dgv_一覧")))
         End Using
     End Sub
 
     <Fact>
     Public Sub ChoosingHandsBackTheCurrentRow()
-        Using dlg = Open(Nothing)
+        Using dlg = DialogTests.Open(StandIn)
             Dim grid = DialogTests.Find(Of DataGridView)(dlg, "dgv_一覧")
             grid.CurrentCell = grid(2, 1)
             DialogTests.Find(Of Button)(dlg, "btn_選択").PerformClick()
