@@ -9,7 +9,7 @@ Module Program
             dlg.AppTitle = "PelnotraDialog Example"
             If args.Length > 1 Then dlg.有効区分 = CInt(args(1))
             dlg.ShowDialog()
-            Console.OutputEncoding = Text.Encoding.UTF8
+            Console.OutputEncoding = New Text.UTF8Encoding(False)
             Console.WriteLine("確定: {0}", dlg.確定)
             Console.WriteLine("商品CD: {0}", dlg.商品CD)
             Console.WriteLine("商品名: {0}", dlg.商品名)
