@@ -130,47 +130,53 @@ Public Class Dia_商品検索TB
         strSQL &= " ORDER BY SYOHIN.商品CD;"
 
         dc = New SqlClient.SqlConnection
-        ' If the connection fails, the grid stays empty and the count label keeps its previous
-        ' text.
+        ' If the connection or the query fails, the grid stays empty and the count label keeps its
+        ' previous text.
         If m_clsICF.ConnectDatabase(dc, m_Local.strConnectionString) = False Then Exit Sub
         cmd = New SqlClient.SqlCommand(strSQL, dc)
-        Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader
-        ' Only the command is disposed here; the reader keeps using the connection, which is
-        ' closed after reading.
-        cmd.Dispose()
+        Dim dr As SqlClient.SqlDataReader = Nothing
+        Try
+            dr = cmd.ExecuteReader
+            ' Only the command is disposed here; the reader keeps using the connection, which is
+            ' closed after reading.
+            cmd.Dispose()
 
-        Dim buffStrings(4) As String
+            Dim buffStrings(4) As String
 
-        While dr.Read()
-            ' The buffer order must match the grid columns コード, 商品名称, カナ名称, 区分, 有効, because btn_選択
-            ' reads the code from column 0 and the name from column 1.
-            buffStrings(0) = dr("商品CD").ToString
-            buffStrings(1) = dr("商品名").ToString
-            buffStrings(2) = dr("カナ名称").ToString
-            buffStrings(3) = dr("名称").ToString
-            buffStrings(4) = dr("有効FLG").ToString
+            While dr.Read()
+                ' The buffer order must match the grid columns コード, 商品名称, カナ名称, 区分, 有効, because btn_選択
+                ' reads the code from column 0 and the name from column 1.
+                buffStrings(0) = dr("商品CD").ToString
+                buffStrings(1) = dr("商品名").ToString
+                buffStrings(2) = dr("カナ名称").ToString
+                buffStrings(3) = dr("名称").ToString
+                buffStrings(4) = dr("有効FLG").ToString
 
-            '---------------------------------------------------------------------
-            ''商品有効FLG
-            '0 - 有効
-            '1 - 無効
-            Select Case m_clsICF.ValEx(buffStrings(4))
-                Case 0
-                    buffStrings(4) = "◎"
-                Case 1
-                    buffStrings(4) = "×"
-                ' Any 有効FLG other than 0 or 1 shows a blank mark.
-                Case Else
-                    buffStrings(4) = String.Empty
-            End Select
-            dgv_一覧.Rows.Add(buffStrings)
-        End While
+                '---------------------------------------------------------------------
+                ''商品有効FLG
+                '0 - 有効
+                '1 - 無効
+                Select Case m_clsICF.ValEx(buffStrings(4))
+                    Case 0
+                        buffStrings(4) = "◎"
+                    Case 1
+                        buffStrings(4) = "×"
+                    ' Any 有効FLG other than 0 or 1 shows a blank mark.
+                    Case Else
+                        buffStrings(4) = String.Empty
+                End Select
+                dgv_一覧.Rows.Add(buffStrings)
+            End While
 
+        Catch ex As Exception
+            dgv_一覧.Rows.Clear()
+            Exit Sub
+        Finally
+            If dr IsNot Nothing Then dr.Close()
 
-        dr.Close()
-
-        dc.Close()
-        dc.Dispose()
+            dc.Close()
+            dc.Dispose()
+        End Try
 
         dgv_一覧.ClearSelection()
 
