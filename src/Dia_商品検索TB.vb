@@ -197,7 +197,7 @@ Public Class Dia_商品検索TB
     ''' <summary>ファンクションキーの制御</summary>
     ''' <param name="sender">呼び出し元オブジェクト</param>
     ''' <param name="e">イベント引数</param>
-    Private Sub Dia9002_商品検索_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Dia_商品検索TB_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         ' KeyPreview is on, so these keys work even while the grid has focus; F12 and Escape both
         ' close without a choice.
@@ -216,7 +216,7 @@ Public Class Dia_商品検索TB
     ''' <summary>画面起動する処理</summary>
     ''' <param name="sender">呼び出し元オブジェクト</param>
     ''' <param name="e">イベント引数</param>
-    Private Sub Dia9002_商品検索_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Dia_商品検索TB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Load builds the list, so ConnectionString and 有効区分 must already be set by then.
         Call Init_Form()
         Call Set_List()
