@@ -229,7 +229,7 @@ Public Class Dia_商品検索TB
     ''' <param name="e">イベント引数</param>
     Private Sub btnFunction_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_選択.Click, _
                                                                                                btn_閉じる.Click
-        Dim intLoop As Integer = 0
+        Dim intRow As Integer = 0
 
         Select Case sender.name
             Case "btn_選択"
@@ -237,9 +237,9 @@ Public Class Dia_商品検索TB
                 ' selection or an empty list brings up the warning.
                 If dgv_一覧.CurrentCell IsNot Nothing AndAlso dgv_一覧.CurrentCell.Selected = True Then
                     ''選択した行の列0の値が商品CD
-                    intLoop = dgv_一覧.CurrentCell.RowIndex
-                    m_Local.int商品CD = m_clsICF.ValEx(dgv_一覧(0, intLoop).Value)
-                    m_Local.str商品名 = dgv_一覧(1, intLoop).Value
+                    intRow = dgv_一覧.CurrentCell.RowIndex
+                    m_Local.int商品CD = m_clsICF.ValEx(dgv_一覧(0, intRow).Value)
+                    m_Local.str商品名 = dgv_一覧(1, intRow).Value
                     m_Local.bln確定 = True
                     Close()
                 Else
